@@ -231,6 +231,8 @@ Module modBegin
     End Class
     Friend Sub ReleaseCOM(ByVal comObj As Object)
         Dim result As Integer = 0
+        ' Objects that are no COM objects have no reference count to release.
+        If Not System.Runtime.InteropServices.Marshal.IsComObject(comObj) Then Exit Sub
         Do
             ' ReleaseComObject returns the remaining reference count. The loop repeats until that
             ' count reaches 0.

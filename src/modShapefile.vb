@@ -528,6 +528,7 @@ L0:
             End If
         Next
 
+        DeleteIndexes = True
         Exit Function
 
 L0:
