@@ -15,9 +15,7 @@ Public Class StartTests
     <Fact>
     Public Sub Info_OpensTheAboutDialog_AndClosesIt()
         RunSta(Sub()
-                   Dim folder As String = NewFolder()
-                   Dim shp As String = WriteShapefile(folder, "info", {Rectangle(0, 0, 1, 1)}, Function(i) New Dictionary(Of String, Object) From {{"NAME", "a"}})
-                   Dim form = OpenForm(shp)
+                   Dim form = OpenForm(SampleShapefile(NewFolder()))
                    Dim title As String = Nothing
                    Answering(Sub() form.cmdInfo.PerformClick(), Sub(f)
                                                                     title = f.Text & "|" & f.Controls.OfType(Of Label)().First().Text

@@ -1,9 +1,10 @@
 Imports System.IO
 Imports System.Reflection
 Imports System.Threading
-Imports NetTopologySuite.Features
 Imports NetTopologySuite.Geometries
 Imports NetTopologySuite.IO.Esri
+Imports NetTopologySuite.IO.Esri.Dbf.Fields
+Imports NetTopologySuite.IO.Esri.Shapefiles.Writers
 
 ''' <summary>
 ''' Runs the form as a user does: each test body runs on its own STA thread, and the modal dialogs
@@ -115,12 +116,27 @@ Friend Module UiDriver
         Return folder
     End Function
 
-    ''' <summary>Writes a shapefile with the geometries and, per feature, the attribute values.</summary>
-    Friend Function WriteShapefile(ByVal folder As String, ByVal name As String, ByVal geometries() As Geometry, ByVal attributes As Func(Of Integer, Dictionary(Of String, Object))) As String
+    ''' <summary>Writes a shapefile with these dBASE fields, one row of values per geometry.</summary>
+    Friend Function WriteShapefile(ByVal folder As String, ByVal name As String, ByVal geometries() As Geometry, ByVal fields() As DbfField, ByVal ParamArray rows()() As Object) As String
         Dim fileName As String = Path.Combine(folder, name & ".shp")
-        Dim features = geometries.Select(Function(g, i) CType(New Feature(g, New AttributesTable(attributes(i))), IFeature)).ToList()
-        Shapefile.WriteAllFeatures(features, fileName)
+        Dim shapeType As ShapeType = If(geometries.Length = 0, ShapeType.Polygon, Shapefile.GetShapeType(geometries(0)))
+        Using writer = Shapefile.OpenWrite(fileName, New ShapefileWriterOptions(shapeType, fields))
+            For i As Integer = 0 To geometries.Length - 1
+                writer.Geometry = geometries(i)
+                For j As Integer = 0 To fields.Length - 1
+                    writer.Fields(j).Value = rows(i)(j)
+                Next
+                writer.Write()
+            Next
+        End Using
         Return fileName
+    End Function
+
+    ''' <summary>Two 100 x 250 rectangles with a string, an integer and a double column.</summary>
+    Friend Function SampleShapefile(ByVal folder As String) As String
+        Return WriteShapefile(folder, "sample", {Rectangle(0, 0, 100, 250), Rectangle(200, 0, 100, 250)},
+                              {New DbfCharacterField("NAME", 20), New DbfNumericInt32Field("COUNT", 9), New DbfNumericDoubleField("VALUE", 19, 8)},
+                              {"first", 1, 1.5}, {"second", 2, 2.25})
     End Function
 
     Friend ReadOnly Factory As New GeometryFactory()
