@@ -11,6 +11,7 @@ Imports ESRI.ArcGIS.Geometry
 Imports NetTopologySuite.IO.Esri
 Imports NetTopologySuite.IO.Esri.Dbf
 Imports NetTopologySuite.IO.Esri.Dbf.Fields
+Imports NetTopologySuite.IO.Esri.Shapefiles.Readers
 Imports NetTopologySuite.IO.Esri.Shapefiles.Writers
 Imports NtsShapeType = NetTopologySuite.IO.Esri.ShapeType
 
@@ -539,7 +540,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         ''' <summary>Reads an existing shapefile and its index definitions.</summary>
         Friend Sub New(ByVal fileName As String)
             m_FileName = fileName
-            Using reader = Shapefile.OpenRead(fileName)
+            Using reader = Shapefile.OpenRead(fileName, New ShapefileReaderOptions With {.GeometryBuilderMode = GeometryBuilderMode.IgnoreInvalidShapes})
                 m_ShapeType = reader.ShapeType
                 m_Encoding = reader.Encoding
                 m_Projection = reader.Projection

@@ -4,6 +4,7 @@ Imports System.Threading
 Imports NetTopologySuite.Geometries
 Imports NetTopologySuite.IO.Esri
 Imports NetTopologySuite.IO.Esri.Dbf.Fields
+Imports NetTopologySuite.IO.Esri.Shapefiles.Readers
 Imports NetTopologySuite.IO.Esri.Shapefiles.Writers
 
 ''' <summary>
@@ -46,7 +47,17 @@ Friend Module UiDriver
                                                    unexpected = If(text, f.Text)
                                                    f.Close()
                                                Else
-                                                   pending.Dequeue()(f)
+                                                   Dim answer As Action(Of Form) = pending.Dequeue()
+                                                   ' Answered after the tick returns: Mono fires no tick while one runs, and
+                                                   ' an answer may open the next dialog.
+                                                   f.BeginInvoke(Sub()
+                                                                      Try
+                                                                          answer(f)
+                                                                      Catch ex As Exception
+                                                                          unexpected = "no answer fits: " & ex.Message
+                                                                          f.Close()
+                                                                      End Try
+                                                                  End Sub)
                                                End If
                                                Exit For
                                            End If
@@ -150,7 +161,7 @@ Friend Module UiDriver
         Dim columns As New List(Of String)
         Dim rows As New List(Of Object())
         Dim geometries As New List(Of Geometry)
-        Using reader = Shapefile.OpenRead(fileName)
+        Using reader = Shapefile.OpenRead(fileName, New ShapefileReaderOptions With {.GeometryBuilderMode = GeometryBuilderMode.IgnoreInvalidShapes})
             columns.AddRange(reader.Fields.Select(Function(f) f.Name & "/" & f.Length & "/" & f.NumericScale))
             Do While reader.Read()
                 rows.Add(reader.Fields.Select(Function(f) f.Value).ToArray())
