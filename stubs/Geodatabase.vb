@@ -598,7 +598,7 @@ Namespace ESRI.ArcGIS.Geodatabase
             options.Projection = m_Projection
             Using writer = Shapefile.OpenWrite(m_FileName, options)
                 For Each row As Feature In m_Rows
-                    writer.Geometry = If(row.Shape Is Nothing, Nothing, CType(row.Shape, ShapeGeometry).Geom)
+                    writer.Geometry = If(If(row.Shape Is Nothing, Nothing, CType(row.Shape, ShapeGeometry).Geom), EmptyShape())
                     For i As Integer = 0 To Columns.Count - 1
                         writer.Fields(i).Value = row.Values(i)
                     Next
@@ -606,6 +606,19 @@ Namespace ESRI.ArcGIS.Geodatabase
                 Next
             End Using
         End Sub
+
+        ''' <summary>What a null shape is written as: an empty geometry of the file's type.</summary>
+        Private Function EmptyShape() As NetTopologySuite.Geometries.Geometry
+            Select Case ShapeType
+                Case esriGeometryType.esriGeometryPoint
+                    Return ShapeGeometry.Factory.CreatePoint()
+                Case esriGeometryType.esriGeometryMultipoint
+                    Return ShapeGeometry.Factory.CreateMultiPoint()
+                Case esriGeometryType.esriGeometryPolyline
+                    Return ShapeGeometry.Factory.CreateMultiLineString()
+            End Select
+            Return ShapeGeometry.Factory.CreatePolygon()
+        End Function
 
         Private Sub SaveIndexes()
             If m_Indexes.Count = 0 Then

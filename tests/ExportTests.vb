@@ -54,6 +54,20 @@ Public Class ExportTests
     End Sub
 
     <Fact>
+    Public Sub Export_KeepsAFeatureWithoutShape()
+        RunSta(Sub()
+                   Dim shp As String = WriteShapefile(NewFolder(), "nulls", {Rectangle(0, 0, 1, 1), Polygon.Empty}, {New DbfCharacterField("NAME", 10)}, {"a"}, {"b"})
+                   Dim form = OpenForm(shp)
+                   Dim target As String = Path.Combine(NewFolder(), "nulls.shp")
+                   Answering(Sub() form.cmdCleanShapeFile.PerformClick(), ChooseFile(target))
+                   form.Close()
+                   Dim copy = ReadBack(target)
+                   Assert.Equal({"a", "b"}, copy.Rows.Select(Function(r) r(0)))
+                   Assert.True(copy.Geometries(1).IsEmpty)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Export_ReplacesAnExistingTarget()
         RunSta(Sub()
                    Dim form = OpenForm(SampleShapefile(NewFolder()))
