@@ -9,6 +9,14 @@ Public Class FieldTests
         form.txtScale.Text = scale
     End Sub
 
+    ''' <summary>Picks the field and enters the type Double with precision 12 and scale 2.</summary>
+    Private Shared Sub ChangeToDouble(ByVal form As frmShapefileAccess, ByVal fieldName As String)
+        DoubleClickField(form, fieldName)
+        form.cboEsriType.Text = "Double"
+        form.txtPrecision.Text = "12"
+        form.txtScale.Text = "2"
+    End Sub
+
     <Fact>
     Public Sub AppendField_WritesAnEmptyColumn()
         RunSta(Sub()
@@ -51,10 +59,7 @@ Public Class FieldTests
         RunSta(Sub()
                    Dim shp As String = SampleShapefile(NewFolder())
                    Dim form = OpenForm(shp)
-                   DoubleClickField(form, "COUNT")
-                   form.cboEsriType.Text = "Double"
-                   form.txtPrecision.Text = "12"
-                   form.txtScale.Text = "2"
+                   ChangeToDouble(form, "COUNT")
                    form.ExecuteChanges.PerformClick()
                    Assert.Equal("Ausführen Änderung beendet!", form.lblStatus.Text)
                    Dim disk = ReadBack(shp)
@@ -70,10 +75,7 @@ Public Class FieldTests
         RunSta(Sub()
                    Dim shp As String = SampleShapefile(NewFolder())
                    Dim form = OpenForm(shp)
-                   DoubleClickField(form, "NAME")
-                   form.cboEsriType.Text = "Double"
-                   form.txtPrecision.Text = "12"
-                   form.txtScale.Text = "2"
+                   ChangeToDouble(form, "NAME")
                    Answering(Sub() form.ExecuteChanges.PerformClick(), Ok)
                    Dim disk = ReadBack(shp)
                    Assert.Equal({"NAME/20/0", "COUNT/9/0", "VALUE/19/8"}, disk.Columns)
