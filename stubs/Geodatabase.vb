@@ -559,11 +559,7 @@ Namespace ESRI.ArcGIS.Geodatabase
             If File.Exists(IndexFileName) Then
                 For Each line As String In File.ReadAllLines(IndexFileName)
                     Dim parts() As String = line.Split(ControlChars.Tab)
-                    Dim definition As New Index With {.Name = parts(0)}
-                    For Each fieldName As String In parts.Skip(1)
-                        CType(definition.Fields, Fields).AddField(Me.Fields.Field(Me.FindField(fieldName)))
-                    Next
-                    m_Indexes.Add(definition)
+                    m_Indexes.Add(NewIndex(parts(0), parts.Skip(1)))
                 Next
             End If
         End Sub
@@ -624,9 +620,25 @@ Namespace ESRI.ArcGIS.Geodatabase
             If m_Indexes.Count = 0 Then
                 File.Delete(IndexFileName)
             Else
-                File.WriteAllLines(IndexFileName, m_Indexes.Select(Function(x) String.Join(ControlChars.Tab, {x.Name}.Concat(Enumerable.Range(0, x.Fields.FieldCount).Select(Function(i) x.Fields.Field(i).Name)))))
+                File.WriteAllLines(IndexFileName, m_Indexes.Select(Function(x) String.Join(ControlChars.Tab, {x.Name}.Concat(FieldNames(x)))))
             End If
         End Sub
+
+        Private Shared Function FieldNames(ByVal index As IIndex) As IEnumerable(Of String)
+            Return Enumerable.Range(0, index.Fields.FieldCount).Select(Function(i) index.Fields.Field(i).Name)
+        End Function
+
+        ''' <summary>An index definition on the class's own fields; a field that doesn't exist is an error.</summary>
+        Private Function NewIndex(ByVal name As String, ByVal fieldNames As IEnumerable(Of String)) As Index
+            Dim classFields As IFields = Fields
+            Dim definition As New Index With {.Name = name}
+            For Each fieldName As String In fieldNames
+                Dim position As Integer = classFields.FindField(fieldName)
+                If position < 0 Then Throw New ArgumentException("Feld " & fieldName & " existiert nicht.")
+                CType(definition.Fields, Fields).AddField(classFields.Field(position))
+            Next
+            Return definition
+        End Function
 
         Public ReadOnly Property Fields As IFields Implements IClass.Fields
             Get
@@ -676,13 +688,7 @@ Namespace ESRI.ArcGIS.Geodatabase
 
         Public Sub AddIndex(ByVal index As IIndex) Implements IClass.AddIndex
             If m_Indexes.Exists(Function(x) String.Equals(x.Name, index.Name, StringComparison.OrdinalIgnoreCase)) Then Throw New ArgumentException("Index " & index.Name & " existiert bereits.")
-            Dim definition As New Index With {.Name = index.Name}
-            For i As Integer = 0 To index.Fields.FieldCount - 1
-                Dim position As Integer = FindField(index.Fields.Field(i).Name)
-                If position < 0 Then Throw New ArgumentException("Feld " & index.Fields.Field(i).Name & " existiert nicht.")
-                CType(definition.Fields, Fields).AddField(Fields.Field(position))
-            Next
-            m_Indexes.Add(definition)
+            m_Indexes.Add(NewIndex(index.Name, FieldNames(index)))
             SaveIndexes()
         End Sub
 
@@ -786,7 +792,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Sub
 
         Public Function InsertFeature(ByVal buffer As IFeatureBuffer) As Object Implements IFeatureCursor.InsertFeature
-            Return m_Class.StoreRow(New Feature(m_Class, -1) With {.Values = CType(buffer, Feature).Values, .Shape = buffer.Shape})
+            Return m_Class.StoreRow(CType(buffer, Feature))
         End Function
     End Class
 
