@@ -811,7 +811,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Sub
 
         Friend Function Copy(ByVal oid As Integer) As Feature
-            Return New Feature(m_Class, oid) With {.Values = CType(Values.Clone(), Object()), .Shape = Shape}
+            Return New Feature(m_Class, oid) With {.Values = CType(Values.Clone(), Object()), .Shape = If(Shape Is Nothing, Nothing, CType(Shape, ShapeGeometry).Copy())}
         End Function
 
         Public Property Shape As IGeometry Implements IFeature.Shape, IFeatureBuffer.Shape

@@ -89,6 +89,11 @@ Namespace ESRI.ArcGIS.Geometry
             IsKnownSimple = True
         End Sub
 
+        ''' <summary>A geometry of its own (Geom is only ever replaced, never changed in place).</summary>
+        Friend Function Copy() As ShapeGeometry
+            Return CType(MemberwiseClone(), ShapeGeometry)
+        End Function
+
         ''' <summary>The class that ArcObjects would hand out for a geometry read from a shapefile.</summary>
         Friend Shared Function Wrap(ByVal g As NtsGeometry) As ShapeGeometry
             Dim result As ShapeGeometry

@@ -38,14 +38,21 @@ Public Class ExportTests
     <Fact>
     Public Sub CleanExport_MakesABowTieValid_WherePlainExportKeepsIt()
         RunSta(Sub()
-                   Dim form = OpenForm(BowTieFile())
+                   Dim shp As String = BowTieFile()
+                   Dim form = OpenForm(shp)
                    Dim plain As String = Path.Combine(NewFolder(), "plain.shp")
                    Dim cleaned As String = Path.Combine(NewFolder(), "cleaned.shp")
-                   Answering(Sub() form.cmdExportOnly.PerformClick(), ChooseFile(plain))
                    Answering(Sub() form.cmdCleanShapeFile.PerformClick(), ChooseFile(cleaned))
                    Assert.Equal("Export Shapefile nach " & Path.ChangeExtension(cleaned, Nothing) & " beendet.", form.lblStatus.Text)
+                   Answering(Sub() form.cmdExportOnly.PerformClick(), ChooseFile(plain))
+                   form.txtFieldName.Text = "NEWF"
+                   form.cboEsriType.Text = "String"
+                   form.txtFieldLength.Text = "5"
+                   form.cmdAppendField.PerformClick()
+                   Assert.Equal("Anfügen von Feld NEWF erfolgreich beendet!", form.lblStatus.Text)
                    form.Close()
                    Assert.False(ReadBack(plain).Geometries.Single().IsValid)
+                   Assert.False(ReadBack(shp).Geometries.Single().IsValid)
                    Dim result As Geometry = ReadBack(cleaned).Geometries.Single()
                    Assert.True(result.IsValid)
                    Assert.Equal(50.0, result.Area, 6)
