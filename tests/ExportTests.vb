@@ -45,9 +45,7 @@ Public Class ExportTests
                    Answering(Sub() form.cmdCleanShapeFile.PerformClick(), ChooseFile(cleaned))
                    Assert.Equal("Export Shapefile nach " & Path.ChangeExtension(cleaned, Nothing) & " beendet.", form.lblStatus.Text)
                    Answering(Sub() form.cmdExportOnly.PerformClick(), ChooseFile(plain))
-                   form.txtFieldName.Text = "NEWF"
-                   form.cboEsriType.Text = "String"
-                   form.txtFieldLength.Text = "5"
+                   EnterField(form, "NEWF", "String", "5", "0", "0")
                    form.cmdAppendField.PerformClick()
                    Assert.Equal("Anfügen von Feld NEWF erfolgreich beendet!", form.lblStatus.Text)
                    form.Close()

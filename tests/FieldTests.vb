@@ -1,14 +1,6 @@
 <Collection("UI")>
 Public Class FieldTests
 
-    Private Shared Sub EnterField(ByVal form As frmShapefileAccess, ByVal name As String, ByVal type As String, ByVal length As String, ByVal precision As String, ByVal scale As String)
-        form.txtFieldName.Text = name
-        form.cboEsriType.Text = type
-        form.txtFieldLength.Text = length
-        form.txtPrecision.Text = precision
-        form.txtScale.Text = scale
-    End Sub
-
     ''' <summary>Picks the field and enters the type Double with precision 12 and scale 2.</summary>
     Private Shared Sub ChangeToDouble(ByVal form As frmShapefileAccess, ByVal fieldName As String)
         DoubleClickField(form, fieldName)

@@ -115,6 +115,14 @@ Friend Module UiDriver
         GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form.lstViewShapeFields, {EventArgs.Empty})
     End Sub
 
+    Friend Sub EnterField(ByVal form As frmShapefileAccess, ByVal name As String, ByVal type As String, ByVal length As String, ByVal precision As String, ByVal scale As String)
+        form.txtFieldName.Text = name
+        form.cboEsriType.Text = type
+        form.txtFieldLength.Text = length
+        form.txtPrecision.Text = precision
+        form.txtScale.Text = scale
+    End Sub
+
     Friend Function Row(ByVal form As frmShapefileAccess, ByVal fieldName As String) As String()
         Dim item As ListViewItem = form.lstViewShapeFields.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(i) i.Text = fieldName)
         Return If(item Is Nothing, Nothing, item.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text).ToArray())
