@@ -111,7 +111,11 @@ Module Clean
 		
 		'Progressbar anzeige löschen
 		MyForm.ProgressBar1.Value = 0
+		ReleaseCOM(pFeatureCursor)
+		pFeatureCursor = Nothing
 		
+		' Buffered rows are written now, so an insert error is reported before the indexes follow.
+		pInsertFeatureCursor.Flush()
 		pInsertFeatureBuffer = Nothing
 		pInsertFeatureCursor = Nothing
 		
@@ -119,7 +123,7 @@ Module Clean
 		CreateIndexes(pInFeatureClass, pNewFeatureClass)
 		
 		Dim sMessage As String
-		If aborted Then
+		If Not aborted Then
 			sMessage = "Operation erfolgreich beendet." & vbLf & vbLf
 		Else
 			sMessage = "Ausführung abgebrochen." & vbLf & vbLf
@@ -131,9 +135,11 @@ Module Clean
 		
 		m_pGxObjectFilter = Nothing
 		m_pGxDialog = Nothing
+		MsgBox(sMessage)
 		
 		Exit Sub
 ErrHandler: 
+		If Not pFeatureCursor Is Nothing Then ReleaseCOM(pFeatureCursor)
 		
 		' lCount is raised before a feature is processed, so an error on the 5th feature reports
 		' 5.

@@ -296,7 +296,8 @@ Partial Friend Class frmShapefileAccess
     End Sub
 
     ''' <summary>
-    ''' Returns True whenever a name was chosen, whether or not the file existed. Both branches fill
+    ''' Returns True whenever a name was chosen, whether or not the file existed, unless it is the
+    ''' open source shapefile or the existing files can't be deleted. Both branches fill
     ''' txtShpOutName and txtWspOutString.
     ''' </summary>
     Private Function SelectTargetFile(ByRef sDialogTitle As String) As Boolean
@@ -315,11 +316,22 @@ Partial Friend Class frmShapefileAccess
                 sFilename = .FileName
                 'If the file already exists, delete it.
                 If FileExists(sFilename) = True Then
+                    ' The open source shapefile is never deleted: it can't be its own target.
+                    If String.Equals(Path.GetFullPath(sFilename), Path.GetFullPath(Path.Combine(txtWorkSpaceString.Text, txtShapefileName.Text & ".shp")), StringComparison.OrdinalIgnoreCase) Then
+                        MsgBox("Das geöffnete Shapefile kann nicht Ziel des Exports sein!")
+                        Return False
+                    End If
                     ' The path minus its three-letter extension plus "*" deletes every file
                     ' sharing the base name, so "C:\data\roads.shp" removes "C:\data\roads.*",
                     ' including the .dbf and .shx parts. This must happen before the export writes
-                    ' to the same name.
-                    Kill(Mid(sFilename, 1, Len(sFilename) - 3) & "*")
+                    ' to the same name. A file that can't be deleted, e.g. a locked one, stops the
+                    ' export with its message.
+                    Try
+                        Kill(Mid(sFilename, 1, Len(sFilename) - 3) & "*")
+                    Catch ex As Exception
+                        MsgBox(ex.Message)
+                        Return False
+                    End Try
                     ' Dropping the last four characters strips ".shp", so "roads.shp" becomes
                     ' "roads".
                     txtShpOutName.Text = Mid(GetClassString(.FileName), 1, Len(GetClassString(.FileName)) - 4)

@@ -197,6 +197,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         Function NextFeature() As IFeature
         Sub UpdateFeature(ByVal feature As IFeature)
         Function InsertFeature(ByVal buffer As IFeatureBuffer) As Object
+        Sub Flush()
     End Interface
 
     ' Named only by routines that no button reaches (CheckSchemaLocks, sbRenameField, ShowUniqueValues).
@@ -794,6 +795,10 @@ Namespace ESRI.ArcGIS.Geodatabase
         Public Function InsertFeature(ByVal buffer As IFeatureBuffer) As Object Implements IFeatureCursor.InsertFeature
             Return m_Class.StoreRow(CType(buffer, Feature))
         End Function
+
+        ''' <summary>Each insert is written at once, so no row waits here to be written.</summary>
+        Public Sub Flush() Implements IFeatureCursor.Flush
+        End Sub
     End Class
 
     ''' <summary>A row (or feature buffer): FID at field 0, Shape at field 1, the dBASE columns after them.</summary>
