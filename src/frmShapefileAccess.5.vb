@@ -78,7 +78,7 @@ ErrSave:
 
             checkValidation = False
 
-        ElseIf iType = 2 And sPrecision > 6 Then
+        ElseIf iType = 1 And sPrecision >= 10 Then
 
             MsgBox("Wenn Precision >= 10 und Feldtyp = Integer, dann wird ein Double-Feld erzeugt!")
 
@@ -130,9 +130,8 @@ ErrSave:
 			Exit Sub
 		End If
 		'OK von Textbox
-		If Len(txtFieldLength.Text) > 0 Then
-            ' CInt rounds text such as "12.6" to 13, and it raises an error on text that is not
-            ' numeric.
+		If IsNumeric(txtFieldLength.Text) Then
+            ' CInt rounds text such as "12.6" to 13. Text that is not numeric counts as no length.
             sFieldLength = CInt(txtFieldLength.Text)
 		Else
 			MsgBox("Bitte Feldlänge eingeben.")
@@ -164,13 +163,13 @@ ErrSave:
 			Exit Sub
 		End If
 		'OK von Textbox
-		If Len(txtPrecision.Text) > 0 Then
-            ' An empty box leaves the current value in place. The TextChanged handlers have
-            ' already reset it to 0 in that case.
+		If IsNumeric(txtPrecision.Text) Then
+            ' An empty or non-numeric box leaves the current value in place. The TextChanged
+            ' handlers have already reset it to 0 in that case.
             sPrecision = CInt(txtPrecision.Text)
 		End If
 		'OK von Textbox
-		If Len(txtScale.Text) > 0 Then
+		If IsNumeric(txtScale.Text) Then
             sScale = CInt(txtScale.Text)
 		End If
 		
@@ -246,13 +245,14 @@ ErrSave:
 		End If
 		
 		' The source name is free again at this point. It is recreated with the new definition,
-		' filled from the helper, and then the helper is dropped.
+		' filled from the helper, and then the helper is dropped. Until then the helper holds the
+		' only copy of the data, so a failure keeps it and shows it in the list.
 		If bSwitchFields2Original = True Then
 			
 			'1. Anfügen Feld mit dem Namen von FieldNameFrom
 			bRes = addOneField(FeatClass, sFieldNameFrom, sAliasName, sType, sFieldLength, sPrecision, sScale)
 			If bRes = False Then
-				iResDelete = sbDeleteField(FeatClass, sFieldnameTo)
+				cmdUpdate_Click(cmdUpdate, New System.EventArgs())
 				lblStatus.Text = ""
 				lblStatus.Refresh()
 				Exit Sub
@@ -263,7 +263,8 @@ ErrSave:
 			lblStatus.Refresh()
 			bRes = copyFieldValues(FeatClass, sFieldnameTo, sFieldNameFrom)
 			If bRes = False Then
-				iResDelete = sbDeleteField(FeatClass, sFieldnameTo)
+				iResDelete = sbDeleteField(FeatClass, sFieldNameFrom)
+				cmdUpdate_Click(cmdUpdate, New System.EventArgs())
 				lblStatus.Text = ""
 				lblStatus.Refresh()
 				Exit Sub
@@ -308,7 +309,7 @@ ErrSave:
 			Exit Sub
 		End If
 		'OK vonTextBox
-		If Len(txtFieldLength.Text) > 0 Then
+		If IsNumeric(txtFieldLength.Text) Then
             sFieldLength = CInt(txtFieldLength.Text)
 		Else
 			MsgBox("Bitte Feldlänge eingeben.")
@@ -332,11 +333,11 @@ ErrSave:
 			Exit Sub
 		End If
 		'OK von Textbox
-		If Len(txtPrecision.Text) > 0 Then
+		If IsNumeric(txtPrecision.Text) Then
             sPrecision = CInt(txtPrecision.Text)
 		End If
 		'OK von Textbox
-		If Len(txtScale.Text) > 0 Then
+		If IsNumeric(txtScale.Text) Then
             sScale = CInt(txtScale.Text)
 		End If
 		
@@ -638,7 +639,7 @@ ErrSave:
 	
 	
 	Private Sub txtFieldLength_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFieldLength.TextChanged
-		If Len(txtFieldLength.Text) = 0 Then
+		If Not IsNumeric(txtFieldLength.Text) Then
             sFieldLength = 0
 		Else
             sFieldLength = CInt(txtFieldLength.Text)
@@ -653,7 +654,7 @@ ErrSave:
 	
 	
 	Private Sub txtPrecision_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtPrecision.TextChanged
-		If Len(txtPrecision.Text) = 0 Then
+		If Not IsNumeric(txtPrecision.Text) Then
 			sPrecision = 0
 		Else
             sPrecision = CInt(txtPrecision.Text)
@@ -662,7 +663,7 @@ ErrSave:
 	
 	
 	Private Sub txtScale_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtScale.TextChanged
-		If Len(txtScale.Text) = 0 Then
+		If Not IsNumeric(txtScale.Text) Then
 			sScale = 0
 		Else
             sScale = CInt(txtScale.Text)

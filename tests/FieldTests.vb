@@ -36,7 +36,9 @@ Public Class FieldTests
                                       ({"S1", "String", "8", "2", "0"}, "Precision und Scale müssen beim Feldtyp String auf 0"),
                                       ({"LONGERNAME1", "String", "8", "0", "0"}, "Bitte Feldnamen mit höchstens 10 Zeichen eingeben!"),
                                       ({"NAME", "String", "8", "0", "0"}, "Feld NAME existiert bereits."),
-                                      ({"OID1", "Object ID", "8", "0", "0"}, "kann in einer dBASE-Tabelle nicht gespeichert werden")}
+                                      ({"OID1", "Object ID", "8", "0", "0"}, "kann in einer dBASE-Tabelle nicht gespeichert werden"),
+                                      ({"L1", "String", "8a", "0", "0"}, "Bitte Feldlänge eingeben."),
+                                      ({"D2", "Double", "12", "1x", "2y"}, "Wenn Precision <= 6 und Feldtyp = Double")}
                        EnterField(form, entry.Item1(0), entry.Item1(1), entry.Item1(2), entry.Item1(3), entry.Item1(4))
                        Answering(Sub() form.cmdAppendField.PerformClick(), Ok)
                        Assert.Contains(entry.Item2, Messages.Last())
