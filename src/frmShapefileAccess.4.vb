@@ -49,9 +49,9 @@ Partial Friend Class frmShapefileAccess
 			pFeature = pFCursor.NextFeature
 
 			'Step1: Number of features to copy for progress bar
-			plngToCount = pFeature.Table.RowCount(pQf)
+			plngToCount = pFeatCls.FeatureCount(pQf)
 			ProgressBar1.Minimum = 0
-			' RowCount uses the same filter as the cursor, so iCounter ends exactly at Maximum.
+			' FeatureCount uses the same filter as the cursor, so iCounter ends exactly at Maximum.
 			' For example, 250 rows give Maximum 250 and the last Value is 250.
 			ProgressBar1.Maximum = plngToCount
 
@@ -83,7 +83,8 @@ Partial Friend Class frmShapefileAccess
 			lblStatus.Text = ""
 			lblStatus.Refresh()
 		Finally
-
+			' The update cursor is released on every path, so it holds no lock on the shapefile.
+			If Not pFCursor Is Nothing Then ReleaseCOM(pFCursor)
 		End Try
 
 	End Function
@@ -494,8 +495,8 @@ ErrorHandling:
 	Private Sub cmdInfo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdInfo.Click
 		Dim newfrmAbout As New frmAbout
 		RegisterLoadedForm(newfrmAbout)
-		frmAbout.ShowDialog()
-		frmAbout.Dispose()
+		newfrmAbout.ShowDialog()
+		newfrmAbout.Dispose()
 	End Sub
 	Private Sub cmdPerimeter_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdPerimeter.Click
 

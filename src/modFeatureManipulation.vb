@@ -663,6 +663,7 @@ LocEXIT:
             Debug.WriteLine(pRow.Value(0))
             pRow = pCur.NextRow
         Loop
+        ReleaseCOM(pCur)
 
     End Sub
 
@@ -685,7 +686,7 @@ LocEXIT:
             pCursor = pFeatureClass.Update(pQFilter, False)
             pFeat = pCursor.NextFeature()
             Dim RecCount As Integer
-            RecCount = pFeat.Table.RowCount(pQFilter)
+            RecCount = pFeatureClass.FeatureCount(pQFilter)
 
             ' The run stops here, before the progress bar is touched, when the class has no
             ' records.

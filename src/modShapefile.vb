@@ -74,7 +74,7 @@ L0:
         pClass = sFeatClass
         pFields = pClass.Fields
 
-        If pFields.FindField(sFieldName) > 0 Then
+        If pFields.FindField(sFieldName) > -1 Then
             Return True
         Else
             Return False
@@ -177,15 +177,18 @@ L0:
         pClassSchemaEdit = pObjClass
         pSchemaLock = pObjClass
         ' The exclusive lock is taken before the schema edits and lowered back to shared
-        ' afterwards. There is no error handler, so an exception leaves the exclusive lock in
-        ' place and reaches the caller.
+        ' afterwards, also when an exception reaches the caller.
         pSchemaLock.ChangeSchemaLock(esriSchemaLock.esriExclusiveSchemaLock)
+        Try
 
-        pClassSchemaEdit.RegisterAsObjectClass("OBJECTID", "")
+            pClassSchemaEdit.RegisterAsObjectClass("OBJECTID", "")
 
-        pClassSchemaEdit.AlterFieldModelName(sFieldNameFrom, sFieldnameTo)
+            pClassSchemaEdit.AlterFieldModelName(sFieldNameFrom, sFieldnameTo)
+            sbRenameField = True
 
-        pSchemaLock.ChangeSchemaLock(esriSchemaLock.esriSharedSchemaLock)
+        Finally
+            pSchemaLock.ChangeSchemaLock(esriSchemaLock.esriSharedSchemaLock)
+        End Try
 
     End Function
 
