@@ -161,20 +161,20 @@ Module modBegin
         ApplHandle = H
     End Function
 
-    Public Function GetHandle(ByVal Class_Renamed As String, ByVal Caption As String) As Integer
+    Public Function GetHandle(ByVal ClassName As String, ByVal Caption As String) As Integer
         Dim H As Integer
         Dim I As Integer
         Dim Buf As String
         Dim FullCaption As String
         ' First try an exact match of class and caption.
-        H = FindWindowA(Class_Renamed, Caption)
+        H = FindWindowA(ClassName, Caption)
         If H <> 0 Then
             GetHandle = H
             Exit Function
         End If
         ' the window wasn't found.
         Caption = UCase(Trim(Caption))
-        H = FindWindowA(Class_Renamed, vbNullString)
+        H = FindWindowA(ClassName, vbNullString)
         ' succeed only if the application's caption
         ' begins with Caption.
         Do Until H = 0

@@ -12,7 +12,7 @@ Imports ESRI.ArcGIS.CatalogUI
 Module modShapefile
 
     Private longueur As Integer
-    Private short_Renamed As String
+    Private shortPath As String
 
     'Declarations API
     Declare Function GetShortPathName Lib "kernel32" Alias "GetShortPathNameA" (ByVal lpszLongPath As String, ByVal lpszShortPath As String, ByVal cchBuffer As Integer) As Integer
@@ -22,11 +22,11 @@ Module modShapefile
 
         ' This is a fixed buffer of 255 characters. GetShortPathName returns the number of
         ' characters written, and returns 0 on failure, which gives an empty string.
-        short_Renamed = Space(255)
+        shortPath = Space(255)
         ' The ANSI entry point is used, so the path is passed as an ANSI string.
-        longueur = GetShortPathName(Path, short_Renamed, Len(short_Renamed))
+        longueur = GetShortPathName(Path, shortPath, Len(shortPath))
         ' The buffer is cut to the length the API reports, which removes the unused padding.
-        ShortPathName = Left(short_Renamed, longueur)
+        ShortPathName = Left(shortPath, longueur)
 
     End Function
 
