@@ -323,11 +323,11 @@ Partial Friend Class frmShapefileAccess
 		Dim flag As Boolean
 		lblStatus.Text = ""
 		lblStatus.Refresh()
-		Dim pTable As IClass
+		Dim pTable As ITable
 		pTable = FeatClass
 		lblStatus.Text = "Sämtliche Indizes werden gelöscht!"
 		lblStatus.Refresh()
-		' DeleteIndexes takes an IClass, so the feature class is passed through that interface.
+		' DeleteIndexes takes an ITable, so the feature class is passed through that interface.
 		flag = DeleteIndexes(pTable)
 		If Not flag Then
 			lblStatus.Text = ""
@@ -422,25 +422,25 @@ Partial Friend Class frmShapefileAccess
 
 		' The four bounding-box fields are added one after another. At the first failure the rest
 		' are skipped, but fields already added stay in the table.
-		flag = addOneField(FeatClass, "XMIN", "XMIN", 3, 18, 17, 5)
+		flag = addOneField(FeatClass, "XMIN", "XMIN", esriFieldType.esriFieldTypeDouble, 18, 17, 5)
 		If Not flag Then
 			lblStatus.Text = ""
 			Exit Sub
 		End If
 
-		flag = addOneField(FeatClass, "YMIN", "YMIN", 3, 18, 17, 5)
+		flag = addOneField(FeatClass, "YMIN", "YMIN", esriFieldType.esriFieldTypeDouble, 18, 17, 5)
 		If Not flag Then
 			lblStatus.Text = ""
 			Exit Sub
 		End If
 
-		flag = addOneField(FeatClass, "XMAX", "XMAX", 3, 18, 17, 5)
+		flag = addOneField(FeatClass, "XMAX", "XMAX", esriFieldType.esriFieldTypeDouble, 18, 17, 5)
 		If Not flag Then
 			lblStatus.Text = ""
 			Exit Sub
 		End If
 
-		flag = addOneField(FeatClass, "YMAX", "YMAX", 3, 18, 17, 5)
+		flag = addOneField(FeatClass, "YMAX", "YMAX", esriFieldType.esriFieldTypeDouble, 18, 17, 5)
 		If Not flag Then
 			lblStatus.Text = ""
 			Exit Sub
@@ -622,12 +622,12 @@ ErrorHandling:
 			Exit Sub
 		End If
 
-		Select Case CInt(fClass.ShapeType)
-			Case Is = 1 ' "POINT"
+		Select Case fClass.ShapeType
+			Case esriGeometryType.esriGeometryPoint
 				If AddFields("X_Coord", "Y_Coord") Then Call AddXY_Points()
-			Case Is = 3 ' "POLYLINE"
+			Case esriGeometryType.esriGeometryPolyline
 				If AddFields("Mid_X", "Mid_Y") Then Call AddXY_Lines()
-			Case Is = 4 ' "POLYGON"
+			Case esriGeometryType.esriGeometryPolygon
 				' Centroid_X and Centroid_Y have exactly 10 characters, the dBASE limit.
 				If AddFields("Centroid_X", "Centroid_Y") Then Call AddXY_Polygons()
 			' Every other shape type, such as multipoint, is rejected with no fields added.

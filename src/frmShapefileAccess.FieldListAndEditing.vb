@@ -54,9 +54,9 @@ ErrSave:
     End Sub
 	
     ''' <summary>
-    ''' The type codes follow the cboEsriType item order set in the Load handler: 2 is Float, 3 is
-    ''' Double and 4 is String. The messages name the cases where the shapefile would get a
-    ''' different type than the one chosen.
+    ''' The type codes are esriFieldType values, which follow the cboEsriType item order set in the
+    ''' Load handler. The messages name the cases where the shapefile would get a different type
+    ''' than the one chosen.
     ''' </summary>
     Private Function checkValidation(ByRef sType As String, ByRef slength As Integer, ByRef sPrecision As Integer, ByRef sScale As Integer) As Boolean
         'Falls Precion <= 6, dann wird Float erzeugt
@@ -66,37 +66,37 @@ ErrSave:
 
         ' With Double, a precision from 0 to 6 is rejected. So is precision 0 with scale 0,
         ' because it falls into this branch first.
-        If iType = 3 And sPrecision < 7 Then
+        If iType = esriFieldType.esriFieldTypeDouble And sPrecision < 7 Then
 
             MsgBox("Wenn Precision <= 6 und Feldtyp = Double, dann wird ein Float-Feld erzeugt!")
 
             checkValidation = False
 
-        ElseIf iType = 2 And sPrecision > 6 Then
+        ElseIf iType = esriFieldType.esriFieldTypeSingle And sPrecision > 6 Then
 
             MsgBox("Wenn Precision > 6 und Feldtyp = Float, dann wird ein Double-Feld erzeugt!")
 
             checkValidation = False
 
-        ElseIf iType = 1 And sPrecision >= 10 Then
+        ElseIf iType = esriFieldType.esriFieldTypeInteger And sPrecision >= 10 Then
 
             MsgBox("Wenn Precision >= 10 und Feldtyp = Integer, dann wird ein Double-Feld erzeugt!")
 
             checkValidation = False
 
-        ElseIf iType = 3 And sPrecision = 0 And sScale = 0 Then
+        ElseIf iType = esriFieldType.esriFieldTypeDouble And sPrecision = 0 And sScale = 0 Then
 
             MsgBox("Wenn Precision = 0, Scale=0 und Feldtyp = Double, dann wird ein Binär-Feld erzeugt!")
 
             checkValidation = False
 
-        ElseIf iType = 2 And sPrecision = 0 And sScale = 0 Then
+        ElseIf iType = esriFieldType.esriFieldTypeSingle And sPrecision = 0 And sScale = 0 Then
 
             MsgBox("Wenn Precision = 0, Scale=0 und Feldtyp = Double, dann wird ein Binär-Feld erzeugt!")
 
             checkValidation = False
 
-        ElseIf iType = 4 And (sPrecision <> 0 Or sScale <> 0) Then
+        ElseIf iType = esriFieldType.esriFieldTypeString And (sPrecision <> 0 Or sScale <> 0) Then
 
             MsgBox("Precision und Scale müssen beim Feldtyp String auf 0 gesetzt werden!")
 
@@ -676,43 +676,43 @@ ErrSave:
 		
 		lblStatus.Text = ""
 		
-		Dim iEsriType As Short
+		Dim iColumn As Short
 		Dim lvi As System.Windows.Forms.ListViewItem
 		For Each lvi In lstViewShapeFields.Items
 			
 			If lvi.Selected Then
 				
-				For iEsriType = 0 To 8
-					If iEsriType = 0 Then
+				For iColumn = 0 To 8
+					If iColumn = 0 Then
 						' Setting txtFieldName fires its TextChanged handler, which overwrites the
 						' alias box. The alias must therefore be set after the name.
 						txtFieldName.Text = lvi.Text
 						txtFieldNameOld.Text = txtFieldName.Text
-					ElseIf iEsriType = 1 Then 
-						txtAliasName.Text = lvi.SubItems(iEsriType).Text
+					ElseIf iColumn = 1 Then 
+						txtAliasName.Text = lvi.SubItems(iColumn).Text
 						txtAliasNameOld.Text = txtAliasName.Text
-					ElseIf iEsriType = 2 Then 
+					ElseIf iColumn = 2 Then 
 						'Feldtyp wird nur von die Combo-Box als Text angezeigt
-						cboEsriType.Text = lvi.SubItems(iEsriType).Text
+						cboEsriType.Text = lvi.SubItems(iColumn).Text
 						' This takes whatever txtEsriType holds right after the combo text is set.
 						txtEsriTypeOld.Text = txtEsriType.Text
-					ElseIf iEsriType = 3 Then 
-						txtFieldLength.Text = lvi.SubItems(iEsriType).Text
+					ElseIf iColumn = 3 Then 
+						txtFieldLength.Text = lvi.SubItems(iColumn).Text
 						txtLengthOld.Text = txtFieldLength.Text
-					ElseIf iEsriType = 4 Then 
-						txtPrecision.Text = lvi.SubItems(iEsriType).Text
+					ElseIf iColumn = 4 Then 
+						txtPrecision.Text = lvi.SubItems(iColumn).Text
 						txtPrecisionOld.Text = txtPrecision.Text
-					ElseIf iEsriType = 5 Then 
-						txtScale.Text = lvi.SubItems(iEsriType).Text
+					ElseIf iColumn = 5 Then 
+						txtScale.Text = lvi.SubItems(iColumn).Text
 						txtScaleOld.Text = txtScale.Text
-					ElseIf iEsriType = 6 Then 
-						txtHasIndex.Text = lvi.SubItems(iEsriType).Text
-					ElseIf iEsriType = 7 Then 
-						txtIsEditable.Text = lvi.SubItems(iEsriType).Text
-					ElseIf iEsriType = 8 Then 
-						txtIsNullable.Text = lvi.SubItems(iEsriType).Text
+					ElseIf iColumn = 6 Then 
+						txtHasIndex.Text = lvi.SubItems(iColumn).Text
+					ElseIf iColumn = 7 Then 
+						txtIsEditable.Text = lvi.SubItems(iColumn).Text
+					ElseIf iColumn = 8 Then 
+						txtIsNullable.Text = lvi.SubItems(iColumn).Text
 					End If
-				Next iEsriType
+				Next iColumn
 			End If
 		Next lvi
 	End Sub
