@@ -217,11 +217,9 @@ errorMsg:
 
             Try
                 RecCount = pFeat.Table.RowCount(pQFilter)
-                Dim errNum As Integer = Err.Number
-                Dim errDescr As String = Err.Description
 
-                If errNum <> 0 Then
-                    MsgBox(errDescr)
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description)
                     Exit Sub
                 End If
             Catch ex As Exception
